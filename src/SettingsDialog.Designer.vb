@@ -1,0 +1,56 @@
+Partial Class SettingsDialog
+    Inherits DevExpress.XtraEditors.XtraForm
+
+    Friend WithEvents txtWatermarkText As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents tblWatermarkTextStyle As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents lblWatermarkColorCap As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents colorWatermarkText As DevExpress.XtraEditors.ColorPickEdit
+    Friend WithEvents chkWatermarkOutline As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents tblLogoPicker As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents txtWatermarkLogoPath As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents btnBrowseLogo As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents cboWatermarkPosition As DevExpress.XtraEditors.ComboBoxEdit
+    Friend WithEvents lblWatermarkOpacity As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents trkWatermarkOpacity As DevExpress.XtraEditors.TrackBarControl
+    Friend WithEvents lblWatermarkSize As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents trkWatermarkSize As DevExpress.XtraEditors.TrackBarControl
+    Friend WithEvents lblWatermarkMargin As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents trkWatermarkMargin As DevExpress.XtraEditors.TrackBarControl
+    Friend WithEvents emptyPrivacy As DevExpress.XtraLayout.EmptySpaceItem
+    Friend WithEvents lciChkStripExif As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents lciWatermarkMode As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents lciWatermarkText As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents lciWatermarkTextStyle As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents lciLogoPicker As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents lciWatermarkPosition As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents lciLblWatermarkOpacity As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents lciTrkWatermarkOpacity As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents lciLblWatermarkSize As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents lciTrkWatermarkSize As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents lciLblWatermarkMargin As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents lciTrkWatermarkMargin As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents lcOutput As DevExpress.XtraLayout.LayoutControl
+    Friend WithEvents rootOutput As DevExpress.XtraLayout.LayoutControlGroup
+    Friend WithEvents grpOutputQuality As DevExpress.XtraLayout.LayoutControlGroup
+    Friend WithEvents chkEnableResize As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents tblResizeDetail As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents spnMaxLongEdge As DevExpress.XtraEditors.SpinEdit
+    Friend WithEvents lblPxUnit As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents chkPreventUpscale As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents cboOutputFormat As DevExpress.XtraEditors.ComboBoxEdit
+    Friend WithEvents lblQuality As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents trkQuality As DevExpress.XtraEditors.TrackBarControl
+    Friend WithEvents grpSeoRename As DevExpress.XtraLayout.LayoutControlGroup
+    Friend WithEvents chkEnableSeoRename As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents txtRenamePrefix As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents tblRenameDetail As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents lblSepCap As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents cboRenameSeparator As DevExpress.XtraEditors.ComboBoxEdit
+    Friend WithEvents lblDigitsCap As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents spnRenameDigits As DevExpress.XtraEditors.SpinEdit
+    Friend WithEvents lblStartCap As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents spnRenameStart As DevExpress.XtraEditors.SpinEdit
+    Friend WithEvents lblRenameSample As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents grpDestination As DevExpress.XtraLayout.LayoutControlGroup
+    Friend WithEvents cboOutputFolderMode As DevExpress.XtraEditors.ComboBoxEdit
+End Class
