@@ -115,9 +115,9 @@ Namespace Services
         Private Shared Sub InspectGdiExifProperties(filePath As String, info As ImageMetadataInfo)
             Try
                 Using stream As New IO.FileStream(filePath, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
-                    ' Passing False, False skips embedded color management and full image-data
-                    ' validation, because only the properties are read here.
-                    Using img As Image = Image.FromStream(stream, False, False)
+                    ' Read through the path: GDI+ on Mono fills property items only for images
+                    ' loaded from a file, never from a stream.
+                    Using img As Image = Image.FromFile(filePath)
                         Dim propIds() As Integer = img.PropertyIdList
                         If propIds Is Nothing OrElse propIds.Length = 0 Then
                             Return
@@ -253,7 +253,7 @@ Namespace Services
 
             Try
                 Using stream As New IO.FileStream(filePath, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
-                    Using img As Image = Image.FromStream(stream, False, False)
+                    Using img As Image = Image.FromFile(filePath)
                         Dim propIds() As Integer = img.PropertyIdList
                         If propIds Is Nothing OrElse propIds.Length = 0 Then
                             Return detail

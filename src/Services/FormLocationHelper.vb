@@ -22,7 +22,7 @@ Namespace Services
         Public Shared Function GetDpiScale(targetForm As Form) As Double
             If targetForm Is Nothing Then Return 1.0
 
-            Dim dpi = targetForm.DeviceDpi
+            Dim dpi = CObj(targetForm).DeviceDpi
 
             If dpi <= 0 Then Return 1.0
 

@@ -548,7 +548,7 @@ Namespace Services
                     Using font As New SKFont(typeface, fontSize, 1.0F, 0.0F)
                         font.Edging = SKFontEdging.Antialias
                         font.Subpixel = True
-                        Dim measuredWidth As Single = font.MeasureText(text, Nothing)
+                        Dim measuredWidth As Single = font.MeasureText(text, CType(Nothing, SKPaint))
                         If measuredWidth > 0 Then
                             ' The text width is capped to the image width minus both margins, with
                             ' a floor of 40.
@@ -559,7 +559,7 @@ Namespace Services
                             ' width is measured again.
                             fontSize = Math.Max(12.0F, Math.Min(fontSize, shortEdge * 0.28F))
                             font.Size = fontSize
-                            measuredWidth = font.MeasureText(text, Nothing)
+                            measuredWidth = font.MeasureText(text, CType(Nothing, SKPaint))
                         End If
 
                         Dim metrics = font.Metrics
@@ -634,7 +634,7 @@ Namespace Services
 
                         Dim topLeft As SKPoint = ComputePositionTopLeft(w, h, imageWidth, imageHeight, margin, preset.WatermarkPosition)
                         Dim destRect As New SKRect(topLeft.X, topLeft.Y, topLeft.X + imageWidth, topLeft.Y + imageHeight)
-                        Using skImage = SKImage.FromBitmap(logo)
+                        Using skImage As SKImage = SKImage.FromBitmap(logo)
                             Using imagePaint As New SKPaint()
                                 imagePaint.IsAntialias = True
                                 ' A white paint with alpha only modulates the logo's opacity.
@@ -741,7 +741,7 @@ Namespace Services
             End If
 
             Try
-                Using skImage = SKImage.FromBitmap(encodingBitmap)
+                Using skImage As SKImage = SKImage.FromBitmap(encodingBitmap)
                     Using skData = skImage.Encode(format, quality)
                         If skData Is Nothing Then
                             Throw New InvalidOperationException($"画像のエンコードに失敗しました（{format}）。")
