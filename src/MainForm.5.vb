@@ -108,23 +108,31 @@ Partial Public Class MainForm
         SetBatchProgressValue(0)
         SetStatusMessage($"一括仕上げを実行中...（0 / {_queueItems.Count} 枚）")
 
+        ' The batch works on a copy of the list, so it does not enumerate the queue collection
+        ' itself.
+        Dim targets As List(Of PhotoQueueItem) = _queueItems.ToList()
         Dim lastReported As Integer = 0
         Dim progress = New Progress(Of BatchProgressInfo)(
             Sub(info As BatchProgressInfo)
-                ' Keeps the last reported position so a cancelled run can leave the bar where it
-                ' stopped.
-                lastReported = info.Current
                 ' Percent is floored. For example, 3 of 8 gives 37.5, which becomes 37. The clamp
-                ' on the next line holds the value within 0 to 100.
-                Dim percent As Integer = CInt(Math.Floor((info.Current / CDbl(info.Total)) * 100.0))
-                SetBatchProgressValue(Math.Max(0, Math.Min(100, percent)))
-                SetStatusMessage(info.Message)
+                ' holds the value within 0 to 100.
+                Dim percent As Integer = CInt(Math.Floor((info.CompletedCount / CDbl(info.TotalCount)) * 100.0))
+                ' Keeps the last reported percentage so a cancelled run can leave the bar where it
+                ' stopped.
+                lastReported = Math.Max(0, Math.Min(100, percent))
+                SetBatchProgressValue(lastReported)
+                SetStatusMessage($"一括仕上げを実行中...（{info.CompletedCount} / {info.TotalCount} 枚）{info.CurrentFileName}")
+                ' Each report carries one photo's result; its row takes it, the status last.
+                Dim target As PhotoQueueItem = targets(info.ItemIndex)
+                If Not String.IsNullOrEmpty(info.OutputPath) Then target.OutputPath = info.OutputPath
+                If info.OutputWidth > 0 Then target.OutputWidth = info.OutputWidth
+                If info.OutputHeight > 0 Then target.OutputHeight = info.OutputHeight
+                If info.OutputFileSizeBytes > 0 Then target.OutputFileSizeBytes = info.OutputFileSizeBytes
+                If Not String.IsNullOrEmpty(info.ErrorMessage) Then target.ErrorMessage = info.ErrorMessage
+                target.Status = info.Status
             End Sub)
 
         Try
-            ' The batch works on a copy of the list, so it does not enumerate the queue collection
-            ' itself.
-            Dim targets As List(Of PhotoQueueItem) = _queueItems.ToList()
             Dim summary As BatchSummaryResult = Await _batchService.ExecuteBatchAsync(targets, _currentPreset, progress, token, overwrite)
 
             If Not String.IsNullOrWhiteSpace(summary.LastOutputDirectory) Then

@@ -94,7 +94,7 @@ Partial Public Class MainForm
             UpdateQueueSummaryLabel()
             UpdateActionEnableStates()
             ' This counts GPS items across the entire queue, not only the items just added.
-            Dim gpsCount As Integer = _queueItems.Count(Function(x) x.HasGpsMetadata)
+            Dim gpsCount As Integer = _queueItems.Where(Function(x) x.HasGpsMetadata).Count()
             If gpsCount > 0 Then
                 SetStatusMessage($"{newItems.Count} 枚追加（GPS位置情報を {gpsCount} 枚検出 — 書き出し時に安全削除）")
             Else
