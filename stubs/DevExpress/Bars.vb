@@ -438,13 +438,14 @@ Namespace DevExpress.XtraBars
         Friend ReadOnly Strips As New List(Of ToolStrip)
 
         ''' <summary>Gives spring labels the width that the other items leave free.</summary>
-        Private Shared Sub FitSpringLabels(strip As ToolStrip)
+        Friend Shared Sub FitSpringLabels(strip As ToolStrip)
             Dim springs = strip.Items.OfType(Of ToolStripStatusLabel)().Where(Function(l) l.Spring).ToList()
             If springs.Count = 0 Then Return
             Dim used = strip.Items.Cast(Of ToolStripItem)().Where(Function(i) Not springs.Contains(TryCast(i, ToolStripStatusLabel))).Sum(Function(i) i.Width + i.Margin.Horizontal)
             Dim free = strip.DisplayRectangle.Width - used - springs.Sum(Function(l) l.Margin.Horizontal) - 2
             For Each label In springs
-                label.Width = Math.Max(40, free \ springs.Count)
+                Dim width = Math.Max(40, free \ springs.Count)
+                If label.Width <> width Then label.Width = width
             Next
         End Sub
 
@@ -496,11 +497,7 @@ Namespace DevExpress.XtraBars
             End Get
             Set(value As Control)
                 _form = value
-                Dim asForm = TryCast(value, System.Windows.Forms.Form)
-                If asForm IsNot Nothing Then
-                    asForm.KeyPreview = True
-                    AddHandler asForm.KeyDown, AddressOf Form_KeyDown
-                End If
+                If value IsNot Nothing Then Application.AddMessageFilter(New ShortcutFilter(Me))
             End Set
         End Property
 
@@ -524,13 +521,35 @@ Namespace DevExpress.XtraBars
             RaiseEvent HighlightedLinkChanged(Me, New HighlightedLinkChangedEventArgs(link, previous))
         End Sub
 
-        Private Sub Form_KeyDown(sender As Object, e As KeyEventArgs)
-            Dim item = Items.FirstOrDefault(Function(i) i.ItemShortcut IsNot Nothing AndAlso i.ItemShortcut.Key = e.KeyData)
-            If item Is Nothing Then Return
-            e.Handled = True
-            e.SuppressKeyPress = True
-            item.PerformClick(Nothing)
-        End Sub
+        ''' <summary>Clicks the item whose shortcut is pressed in a control of the manager's form.</summary>
+        Private Class ShortcutFilter
+            Implements IMessageFilter
+
+            Private Const WmKeyDown As Integer = &H100
+            Private Const WmSysKeyDown As Integer = &H104
+            Private ReadOnly _manager As BarManager
+
+            Public Sub New(manager As BarManager)
+                _manager = manager
+            End Sub
+
+            Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
+                If m.Msg <> WmKeyDown AndAlso m.Msg <> WmSysKeyDown Then Return False
+                Dim target = Control.FromChildHandle(m.HWnd)
+                Dim form = _manager._form
+                If form Is Nothing Then Return False
+                ' A key with no focused window (no window manager gave the focus back) goes to the
+                ' form unless another form is active.
+                Dim active = System.Windows.Forms.Form.ActiveForm
+                Dim inForm = If(target IsNot Nothing, target.FindForm() Is form, active Is Nothing OrElse active Is form)
+                If Not inForm Then Return False
+                Dim pressed = CType(m.WParam.ToInt32() And &HFFFF, Keys) Or Control.ModifierKeys
+                Dim item = _manager.Items.FirstOrDefault(Function(i) i.ItemShortcut IsNot Nothing AndAlso i.ItemShortcut.Key = pressed)
+                If item Is Nothing Then Return False
+                item.PerformClick(Nothing)
+                Return True
+            End Function
+        End Class
 
         ''' <summary>Adds a view of each linked item, with a separator before each group.</summary>
         Friend Shared Sub FillLinks(target As ToolStripItemCollection, links As List(Of LinkPersistInfo), inMenu As Boolean, onStatusBar As Boolean)
@@ -564,6 +583,7 @@ Namespace DevExpress.XtraBars
                 If Controller IsNot Nothing Then looks = Controller.AppearancesBar.Bar
             End If
             strip.Dock = DockStyle.None
+            If bar Is StatusBar Then AddHandler strip.Layout, Sub() BarDockControl.FitSpringLabels(strip)
             strip.Text = bar.Text
             If looks IsNot Nothing AndAlso looks.Options.UseFont Then strip.Font = looks.Font
             FillLinks(strip.Items, bar.LinksPersistInfo, False, bar Is StatusBar)
