@@ -984,6 +984,7 @@ Namespace DevExpress.XtraEditors
 
         Public Sub New()
             Host(_button)
+            _button.Dock = DockStyle.None
             AddHandler Appearance.Changed, Sub() Appearance.ApplyTo(_button)
             AddHandler _button.Click, Sub() OnClick(EventArgs.Empty)
         End Sub
@@ -1018,6 +1019,22 @@ Namespace DevExpress.XtraEditors
         Public Sub PerformClick() Implements IButtonControl.PerformClick
             OnClick(EventArgs.Empty)
         End Sub
+
+        ' Padding spaces the text inside the button, so the button still fills the whole control.
+        Protected Overrides Sub OnLayout(levent As LayoutEventArgs)
+            MyBase.OnLayout(levent)
+            _button.Bounds = ClientRectangle
+        End Sub
+
+        Protected Overrides Sub OnPaddingChanged(e As EventArgs)
+            MyBase.OnPaddingChanged(e)
+            _button.Padding = Padding
+        End Sub
+
+        Public Overrides Function GetPreferredSize(proposedSize As Size) As Size
+            Dim best = CalcBestSize()
+            Return New Size(Math.Max(best.Width, MinimumSize.Width), Math.Max(best.Height, MinimumSize.Height))
+        End Function
 
         Public Function CalcBestSize() As Size
             Dim textSize = TextRenderer.MeasureText(Text, _button.Font)
