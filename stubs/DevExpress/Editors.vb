@@ -609,7 +609,7 @@ Namespace DevExpress.XtraEditors
     Public Class ComboBoxEdit
         Inherits BaseControl
 
-        Private ReadOnly _combo As New ComboBox() With {.DropDownStyle = ComboBoxStyle.DropDownList}
+        Private ReadOnly _combo As New ComboBox() With {.DropDownStyle = ComboBoxStyle.DropDownList, .DrawMode = DrawMode.OwnerDrawFixed}
 
         Public Sub New()
             Me.New(New RepositoryItemComboBox())
@@ -620,6 +620,7 @@ Namespace DevExpress.XtraEditors
             Properties = settings
             Host(_combo)
             RefillItems()
+            AddHandler _combo.DrawItem, AddressOf DrawListItem
             AddHandler Properties.Items.Changed, Sub() RefillItems()
             AddHandler _combo.SelectedIndexChanged, Sub()
                                                        RaiseEvent SelectedIndexChanged(Me, EventArgs.Empty)
@@ -636,6 +637,19 @@ Namespace DevExpress.XtraEditors
             _combo.Items.Clear()
             _combo.Items.AddRange(Properties.Items.ToArray())
             _combo.EndUpdate()
+        End Sub
+
+        ''' <summary>
+        ''' Draws each entry with TextRenderer: Mono's own drop-down list leaves Japanese text out.
+        ''' </summary>
+        Private Sub DrawListItem(sender As Object, e As DrawItemEventArgs)
+            e.DrawBackground()
+            If e.Index >= 0 Then
+                Dim selected = (e.State And DrawItemState.Selected) = DrawItemState.Selected
+                TextRenderer.DrawText(e.Graphics, _combo.GetItemText(_combo.Items(e.Index)), e.Font, e.Bounds,
+                                      If(selected, SystemColors.HighlightText, _combo.ForeColor), TextFormatFlags.Left Or TextFormatFlags.VerticalCenter Or TextFormatFlags.NoPrefix)
+            End If
+            e.DrawFocusRectangle()
         End Sub
 
         Friend Sub CloseDropDown()
