@@ -130,13 +130,11 @@ Namespace DevExpress.XtraBars
     Public Class HighlightedLinkChangedEventArgs
         Inherits EventArgs
 
-        Public Sub New(link As BarItemLink, prevLink As BarItemLink)
+        Public Sub New(link As BarItemLink)
             Me.Link = link
-            Me.PrevLink = prevLink
         End Sub
 
         Public ReadOnly Property Link As BarItemLink
-        Public ReadOnly Property PrevLink As BarItemLink
     End Class
 
     Public Class BarItemAppearances
@@ -399,7 +397,7 @@ Namespace DevExpress.XtraBars
             view.Width = EditWidth
             Dim host = TryCast(view, ToolStripControlHost)
             Dim combo = If(host Is Nothing, Nothing, TryCast(host.Control, ComboBoxEdit))
-            If combo IsNot Nothing AndAlso Not Object.Equals(combo.SelectedItem, _editValue) Then combo.EditValue = _editValue
+            If combo IsNot Nothing AndAlso Not Object.Equals(combo.SelectedItem, _editValue) Then combo.SelectedItem = _editValue
             Dim bar = TryCast(view, ToolStripProgressBar)
             If bar IsNot Nothing Then
                 Dim number As Integer
@@ -516,9 +514,8 @@ Namespace DevExpress.XtraBars
 
         Friend Sub SetHighlightedLink(link As BarItemLink)
             If link Is _highlighted Then Return
-            Dim previous = _highlighted
             _highlighted = link
-            RaiseEvent HighlightedLinkChanged(Me, New HighlightedLinkChangedEventArgs(link, previous))
+            RaiseEvent HighlightedLinkChanged(Me, New HighlightedLinkChangedEventArgs(link))
         End Sub
 
         ''' <summary>Clicks the item whose shortcut is pressed in a control of the manager's form.</summary>

@@ -33,10 +33,7 @@ Namespace DevExpress.XtraEditors.Controls
 
     Public Class EditorButton
         Public Sub New(kind As ButtonPredefines)
-            Me.Kind = kind
         End Sub
-
-        Public ReadOnly Property Kind As ButtonPredefines
     End Class
 
     Public Class RadioGroupItem
@@ -352,8 +349,6 @@ Namespace DevExpress.XtraEditors
             inner.Dock = DockStyle.Fill
             Controls.Add(inner)
             AddHandler inner.MouseUp, Sub(s, e) OnMouseUp(e)
-            AddHandler inner.MouseDown, Sub(s, e) OnMouseDown(e)
-            AddHandler inner.KeyDown, Sub(s, e) OnKeyDown(e)
         End Sub
 
         Public Overrides Function GetPreferredSize(proposedSize As Size) As Size
@@ -391,12 +386,6 @@ Namespace DevExpress.XtraEditors
             End Set
         End Property
 
-        Protected Overridable ReadOnly Property DisplayText As String
-            Get
-                Return Text
-            End Get
-        End Property
-
         Private ReadOnly Property Wraps As Boolean
             Get
                 If Appearance.TextOptions.WordWrap = WordWrap.NoWrap Then Return False
@@ -417,7 +406,7 @@ Namespace DevExpress.XtraEditors
         Public Overrides Function GetPreferredSize(proposedSize As Size) As Size
             Dim widthLimit = If(_autoSizeMode = LabelAutoSizeMode.Vertical OrElse (Wraps AndAlso proposedSize.Width > 0),
                                 Math.Max(1, If(proposedSize.Width > 0, proposedSize.Width, Width) - Padding.Horizontal), Integer.MaxValue)
-            Dim measured = TextRenderer.MeasureText(If(DisplayText.Length = 0, " ", DisplayText), Font, New Size(widthLimit, Integer.MaxValue), TextFlags)
+            Dim measured = TextRenderer.MeasureText(If(Text.Length = 0, " ", Text), Font, New Size(widthLimit, Integer.MaxValue), TextFlags)
             Return New Size(measured.Width + Padding.Horizontal, measured.Height + Padding.Vertical)
         End Function
 
@@ -460,7 +449,7 @@ Namespace DevExpress.XtraEditors
 
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             Dim area = New Rectangle(Padding.Left, Padding.Top, Width - Padding.Horizontal, Height - Padding.Vertical)
-            TextRenderer.DrawText(e.Graphics, DisplayText, Font, area, If(Enabled, ForeColor, SystemColors.GrayText), TextFlags)
+            TextRenderer.DrawText(e.Graphics, Text, Font, area, If(Enabled, ForeColor, SystemColors.GrayText), TextFlags)
         End Sub
     End Class
 
@@ -469,12 +458,11 @@ Namespace DevExpress.XtraEditors
         Inherits BaseControl
 
         Private ReadOnly _link As New LinkLabel() With {.AutoSize = False}
-        Private _href As String = String.Empty
 
         Public Sub New()
             Host(_link)
             AddHandler Appearance.Changed, Sub() Appearance.ApplyTo(_link)
-            AddHandler _link.LinkClicked, Sub() RaiseEvent HyperlinkClick(Me, New HyperlinkClickEventArgs() With {.Link = _href, .Text = _link.Text})
+            AddHandler _link.LinkClicked, Sub() RaiseEvent HyperlinkClick(Me, New HyperlinkClickEventArgs())
         End Sub
 
         Public ReadOnly Property Appearance As New AppearanceObject()
@@ -485,11 +473,9 @@ Namespace DevExpress.XtraEditors
             MyBase.OnTextChanged(e)
             Dim match = System.Text.RegularExpressions.Regex.Match(Text, "<href=([^>]*)>(.*?)</href>")
             If match.Success Then
-                _href = match.Groups(1).Value
                 _link.Text = Text.Substring(0, match.Index) & match.Groups(2).Value & Text.Substring(match.Index + match.Length)
                 _link.LinkArea = New LinkArea(match.Index, match.Groups(2).Value.Length)
             Else
-                _href = String.Empty
                 _link.Text = Text
                 _link.LinkArea = New LinkArea(0, 0)
             End If
@@ -672,24 +658,6 @@ Namespace DevExpress.XtraEditors
             End Get
             Set(value As Object)
                 _combo.SelectedItem = value
-            End Set
-        End Property
-
-        Public Property EditValue As Object
-            Get
-                Return _combo.SelectedItem
-            End Get
-            Set(value As Object)
-                _combo.SelectedItem = value
-            End Set
-        End Property
-
-        Public Overrides Property Text As String
-            Get
-                Return _combo.Text
-            End Get
-            Set(value As String)
-                _combo.Text = value
             End Set
         End Property
 
@@ -901,7 +869,6 @@ Namespace DevExpress.XtraEditors
         Public ReadOnly Property Properties As RepositoryItemRadioGroup
 
         Public Event SelectedIndexChanged As EventHandler
-        Public Event EditValueChanged As EventHandler
 
         Public Property AutoSizeInLayoutControl As Boolean
 
@@ -949,7 +916,6 @@ Namespace DevExpress.XtraEditors
                     _buttons(i).Checked = (i = value)
                 Next
                 RaiseEvent SelectedIndexChanged(Me, EventArgs.Empty)
-                RaiseEvent EditValueChanged(Me, EventArgs.Empty)
             End Set
         End Property
 

@@ -201,7 +201,7 @@ Namespace DevExpress.XtraGrid.Views.Grid
                 table.Columns.Add(shown)
             Next
             AddHandler table.CurrentCellChanged, Sub() RaiseFocusedRowChanged()
-            AddHandler table.SelectionChanged, Sub() RaiseEvent SelectionChanged(Me, New SelectionChangedEventArgs(CollectionChangeAction.Refresh, GridControl.InvalidRowHandle))
+            AddHandler table.SelectionChanged, Sub() RaiseEvent SelectionChanged(Me, New SelectionChangedEventArgs())
             AddHandler table.MouseDoubleClick, Sub(s, e) RaiseEvent DoubleClick(Me, New DXMouseEventArgs(e.Button, e.Clicks, e.X, e.Y, e.Delta))
             AddHandler table.CellFormatting, AddressOf Table_CellFormatting
         End Sub

@@ -191,9 +191,6 @@ Namespace DevExpress.Utils
     Public Class ToolTipController
         Inherits Component
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(container As IContainer)
             container.Add(Me)
         End Sub
@@ -232,11 +229,9 @@ Namespace DevExpress.Utils
         Public Property SvgImageSize As Size = New Size(16, 16)
         Public Property SvgImageColorizationMode As SvgImageColorizationMode
         Public Property ImageToTextIndent As Integer = -1
-        Public Property Image As Image
 
-        ''' <summary>The image to show: the set Image, else the SVG image drawn at SvgImageSize.</summary>
+        ''' <summary>The SVG image drawn at SvgImageSize, or Nothing without one.</summary>
         Public Function Render() As Image
-            If Image IsNot Nothing Then Return Image
             If SvgImage Is Nothing Then Return Nothing
             Return SvgImage.Render(SvgImageSize)
         End Function
@@ -244,9 +239,6 @@ Namespace DevExpress.Utils
 
     Public Class HyperlinkClickEventArgs
         Inherits EventArgs
-
-        Public Property Link As String = String.Empty
-        Public Property Text As String = String.Empty
     End Class
 
     Public Class DXMouseEventArgs
@@ -255,8 +247,6 @@ Namespace DevExpress.Utils
         Public Sub New(buttons As MouseButtons, clicks As Integer, x As Integer, y As Integer, delta As Integer)
             MyBase.New(buttons, clicks, x, y, delta)
         End Sub
-
-        Public Property Handled As Boolean
     End Class
 
 End Namespace
@@ -279,14 +269,6 @@ Namespace DevExpress.Data
 
     Public Class SelectionChangedEventArgs
         Inherits EventArgs
-
-        Public Sub New(action As CollectionChangeAction, controllerRow As Integer)
-            Me.Action = action
-            Me.ControllerRow = controllerRow
-        End Sub
-
-        Public ReadOnly Property Action As CollectionChangeAction
-        Public ReadOnly Property ControllerRow As Integer
     End Class
 
 End Namespace
