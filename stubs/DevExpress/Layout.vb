@@ -15,7 +15,6 @@ Namespace DevExpress.XtraLayout.Utils
     Public Enum LayoutVisibility
         Always
         Never
-        OnlyInRuntime
         OnlyInCustomization
     End Enum
 
@@ -98,7 +97,7 @@ Namespace DevExpress.XtraLayout
 
         Friend ReadOnly Property IsShown As Boolean
             Get
-                Return _visibility = LayoutVisibility.Always OrElse _visibility = LayoutVisibility.OnlyInRuntime
+                Return _visibility = LayoutVisibility.Always
             End Get
         End Property
 
