@@ -114,7 +114,6 @@ Namespace Services
         ''' </summary>
         Private Shared Sub InspectGdiExifProperties(filePath As String, info As ImageMetadataInfo)
             Try
-                Using stream As New IO.FileStream(filePath, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
                     ' Read through the path: GDI+ on Mono fills property items only for images
                     ' loaded from a file, never from a stream.
                     Using img As Image = Image.FromFile(filePath)
@@ -161,7 +160,6 @@ Namespace Services
                             End Try
                         End If
                     End Using
-                End Using
             Catch
                 ' プロパティ解析の失敗は許容
             End Try
@@ -252,7 +250,6 @@ Namespace Services
             End If
 
             Try
-                Using stream As New IO.FileStream(filePath, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
                     Using img As Image = Image.FromFile(filePath)
                         Dim propIds() As Integer = img.PropertyIdList
                         If propIds Is Nothing OrElse propIds.Length = 0 Then
@@ -313,7 +310,6 @@ Namespace Services
                             detail.GpsSummary = TryFormatGpsCoordinates(img, idSet)
                         End If
                     End Using
-                End Using
             Catch
             End Try
 

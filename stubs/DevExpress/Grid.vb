@@ -51,14 +51,6 @@ Namespace DevExpress.XtraGrid.Views.Base
 
     Public Class FocusedRowChangedEventArgs
         Inherits EventArgs
-
-        Public Sub New(prevFocusedRowHandle As Integer, focusedRowHandle As Integer)
-            Me.PrevFocusedRowHandle = prevFocusedRowHandle
-            Me.FocusedRowHandle = focusedRowHandle
-        End Sub
-
-        Public ReadOnly Property PrevFocusedRowHandle As Integer
-        Public ReadOnly Property FocusedRowHandle As Integer
     End Class
 
 End Namespace
@@ -209,9 +201,8 @@ Namespace DevExpress.XtraGrid.Views.Grid
         Private Sub RaiseFocusedRowChanged()
             Dim focused = FocusedRowHandle
             If focused = _lastFocused Then Return
-            Dim previous = _lastFocused
             _lastFocused = focused
-            RaiseEvent FocusedRowChanged(Me, New FocusedRowChangedEventArgs(previous, focused))
+            RaiseEvent FocusedRowChanged(Me, New FocusedRowChangedEventArgs())
         End Sub
 
         Private Sub Table_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs)
