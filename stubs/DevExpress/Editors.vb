@@ -512,8 +512,9 @@ Namespace DevExpress.XtraEditors
             End Set
         End Property
 
+        ''' <summary>With AutoWidth the caption keeps one line; else it wraps at the width given.</summary>
         Public Overrides Function GetPreferredSize(proposedSize As Size) As Size
-            Dim textWidth = Math.Max(1, If(proposedSize.Width > 0, proposedSize.Width, Width) - 24)
+            Dim textWidth = If(Properties.AutoWidth, Integer.MaxValue, Math.Max(1, If(proposedSize.Width > 0, proposedSize.Width, Width) - 24))
             Dim measured = TextRenderer.MeasureText(_box.Text & " ", _box.Font, New Size(textWidth, Integer.MaxValue), TextFormatFlags.WordBreak)
             Return New Size(measured.Width + 24, Math.Max(22, measured.Height + 6))
         End Function
@@ -607,6 +608,7 @@ Namespace DevExpress.XtraEditors
             Host(_combo)
             RefillItems()
             AddHandler _combo.DrawItem, AddressOf DrawListItem
+            AddHandler _combo.SizeChanged, Sub() _combo.DropDownWidth = Math.Max(_combo.Width, Properties.PopupFormMinSize.Width)
             AddHandler Properties.Items.Changed, Sub() RefillItems()
             AddHandler _combo.SelectedIndexChanged, Sub()
                                                        RaiseEvent SelectedIndexChanged(Me, EventArgs.Empty)
@@ -676,7 +678,20 @@ Namespace DevExpress.XtraEditors
     Public Class SpinEdit
         Inherits BaseControl
 
-        Private ReadOnly _spin As New NumericUpDown() With {.Minimum = Decimal.MinValue, .Maximum = Decimal.MaxValue}
+        Private ReadOnly _spin As New SpinBox() With {.Minimum = Decimal.MinValue, .Maximum = Decimal.MaxValue}
+
+        ''' <summary>
+        ''' Mono's box marks the text it shows as "changing" until a change event clears the mark; showing
+        ''' a text that is already there left the mark set, so the next typing was not taken as an edit.
+        ''' </summary>
+        Private Class SpinBox
+            Inherits NumericUpDown
+
+            Protected Overrides Sub UpdateEditText()
+                MyBase.UpdateEditText()
+                ChangingText = False
+            End Sub
+        End Class
 
         Public Sub New()
             Properties = New RepositoryItemSpinEdit(_spin)

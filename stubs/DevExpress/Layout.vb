@@ -167,6 +167,7 @@ Namespace DevExpress.XtraLayout
             End If
             If _control.Parent IsNot host Then host.Controls.Add(_control)
             _control.Dock = DockStyle.None
+            _control.AutoSize = False ' the item gives the size; an auto-sized panel would shrink back
             _control.Bounds = New Rectangle(bounds.X + Spacing + captionW, bounds.Y + Spacing,
                                             Math.Max(1, bounds.Width - captionW - 2 * Spacing), Math.Max(1, bounds.Height - 2 * Spacing))
             _control.Visible = True

@@ -98,6 +98,27 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub SettingsDialogTakesNumberTypedIntoSpinBox()
+        Dim result As BatchPreset = Nothing
+        Dim sample As String = Nothing
+
+        ShowAndRun(Function() New SettingsDialog(New BatchPreset() With {.RenameStartNumber = 1}, New AppUserSettings()),
+                   Function(form)
+                       Dim dialog = DirectCast(form, SettingsDialog)
+                       Dim spin = dialog.spnRenameStart.Controls.OfType(Of NumericUpDown)().Single()
+                       spin.Controls.OfType(Of TextBox)().Single().Text = "7"
+                       spin.UpButton()
+                       sample = dialog.lblRenameSample.Text
+                       dialog.btnOk.PerformClick()
+                       result = dialog.ResultPreset
+                       Return Task.CompletedTask
+                   End Function)
+
+        Assert.Equal(8, result.RenameStartNumber)
+        Assert.Contains("-08.", sample)
+    End Sub
+
+    <Fact>
     Public Sub BatchFromTheFormGivesEachRowItsResult()
         Dim folder = NewTempFolder()
         MakeImage(Path.Combine(folder, "a.jpg"), 300, 200)
