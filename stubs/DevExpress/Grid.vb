@@ -296,6 +296,31 @@ Namespace DevExpress.XtraGrid
         Inherits List(Of BaseView)
     End Class
 
+    ''' <summary>
+    ''' The table of a grid control. Mono's DataGridView moves the selection on a right mouse-down and
+    ''' does not toggle a row on a ctrl-click: here a right press leaves the selection to the program's
+    ''' MouseUp handler, and a ctrl-click adds or removes one row, keeping the others.
+    ''' </summary>
+    Friend Class GridTable
+        Inherits DataGridView
+
+        Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
+            If e.Button = MouseButtons.Right Then Return
+            Dim hit = HitTest(e.X, e.Y)
+            If e.Button = MouseButtons.Left AndAlso (ModifierKeys And Keys.Control) = Keys.Control AndAlso hit.RowIndex >= 0 Then
+                Dim row = Rows(hit.RowIndex)
+                Dim kept = SelectedRows.Cast(Of DataGridViewRow)().Where(Function(r) r IsNot row).ToList()
+                Dim selectRow = Not row.Selected
+                CurrentCell = row.Cells(Math.Max(0, hit.ColumnIndex))
+                ClearSelection()
+                kept.ForEach(Sub(r) r.Selected = True)
+                row.Selected = selectRow
+                Return
+            End If
+            MyBase.OnMouseDown(e)
+        End Sub
+    End Class
+
     ''' <summary>A read-only DataGridView showing DataSource through its main view.</summary>
     Public Class GridControl
         Inherits Control
@@ -303,7 +328,7 @@ Namespace DevExpress.XtraGrid
 
         Public Const InvalidRowHandle As Integer = Integer.MinValue
 
-        Friend ReadOnly Table As New DataGridView() With {
+        Friend ReadOnly Table As New GridTable() With {
             .Dock = DockStyle.Fill, .AllowUserToAddRows = False, .AllowUserToDeleteRows = False, .AllowUserToResizeRows = False,
             .SelectionMode = DataGridViewSelectionMode.FullRowSelect, .BackgroundColor = SystemColors.Window, .BorderStyle = BorderStyle.None}
         Private _mainView As BaseView

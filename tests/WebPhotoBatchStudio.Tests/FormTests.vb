@@ -119,6 +119,39 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub RightClickOnSelectedRowKeepsMultiSelection()
+        Dim folder = NewTempFolder()
+        For Each name In {"a.jpg", "b.jpg", "c.jpg"}
+            MakeImage(Path.Combine(folder, name), 60, 40)
+        Next
+        Dim keptAfterSelectedRow As Integer = 0
+        Dim selectedAfterOtherRow As Integer = 0
+
+        ShowAndRun(Function() New MainForm(),
+                   Async Function(form)
+                       Dim main = DirectCast(form, MainForm)
+                       Await CallPrivate(form, "AddPathsToQueueAsync", New List(Of String) From {folder})
+                       Dim table = main.gridQueue.Controls.OfType(Of DataGridView)().Single()
+                       Dim rightClick = Sub(row As Integer)
+                                            Dim cell = table.GetCellDisplayRectangle(0, row, False)
+                                            Dim args As New MouseEventArgs(MouseButtons.Right, 1, cell.X + 5, cell.Y + 5, 0)
+                                            For Each handler In {"OnMouseDown", "OnMouseUp"}
+                                                table.GetType().GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(table, {args})
+                                            Next
+                                        End Sub
+                       main.viewQueue.SelectRow(0)
+                       main.viewQueue.SelectRow(1)
+                       rightClick(1)
+                       keptAfterSelectedRow = main.viewQueue.GetSelectedRows().Length
+                       rightClick(2)
+                       selectedAfterOtherRow = main.viewQueue.GetSelectedRows().Single()
+                   End Function)
+
+        Assert.Equal(2, keptAfterSelectedRow)
+        Assert.Equal(2, selectedAfterOtherRow)
+    End Sub
+
+    <Fact>
     Public Sub BatchFromTheFormGivesEachRowItsResult()
         Dim folder = NewTempFolder()
         MakeImage(Path.Combine(folder, "a.jpg"), 300, 200)
