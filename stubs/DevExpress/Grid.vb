@@ -165,7 +165,7 @@ Namespace DevExpress.XtraGrid.Views.Grid
         Public Event RowCellStyle(sender As Object, e As RowCellStyleEventArgs)
         Public Event PopupMenuShowing(sender As Object, e As PopupMenuShowingEventArgs)
 
-        Private ReadOnly Property Table As DataGridView
+        Private ReadOnly Property Table As GridTable
             Get
                 Return If(GridControl Is Nothing, Nothing, GridControl.Table)
             End Get
@@ -232,11 +232,7 @@ Namespace DevExpress.XtraGrid.Views.Grid
             End Get
             Set(value As Integer)
                 If Table Is Nothing OrElse value < 0 OrElse value >= Table.RowCount OrElse Table.ColumnCount = 0 Then Return
-                Dim selected = GetSelectedRows()
-                Table.CurrentCell = Table.Rows(value).Cells(0)
-                For Each handle In selected
-                    If handle < Table.RowCount Then Table.Rows(handle).Selected = True
-                Next
+                Table.MoveCurrentRowKeepingSelection(value)
             End Set
         End Property
 
@@ -308,16 +304,19 @@ Namespace DevExpress.XtraGrid
             If e.Button = MouseButtons.Right Then Return
             Dim hit = HitTest(e.X, e.Y)
             If e.Button = MouseButtons.Left AndAlso (ModifierKeys And Keys.Control) = Keys.Control AndAlso hit.RowIndex >= 0 Then
-                Dim row = Rows(hit.RowIndex)
-                Dim kept = SelectedRows.Cast(Of DataGridViewRow)().Where(Function(r) r IsNot row).ToList()
-                Dim selectRow = Not row.Selected
-                CurrentCell = row.Cells(Math.Max(0, hit.ColumnIndex))
-                ClearSelection()
-                kept.ForEach(Sub(r) r.Selected = True)
-                row.Selected = selectRow
+                Dim selectRow = Not Rows(hit.RowIndex).Selected
+                MoveCurrentRowKeepingSelection(hit.RowIndex)
+                Rows(hit.RowIndex).Selected = selectRow
                 Return
             End If
             MyBase.OnMouseDown(e)
+        End Sub
+
+        ''' <summary>Makes the row current; the rows selected before stay selected.</summary>
+        Friend Sub MoveCurrentRowKeepingSelection(rowIndex As Integer)
+            Dim kept = SelectedRows.Cast(Of DataGridViewRow)().ToList()
+            CurrentCell = Rows(rowIndex).Cells(0)
+            kept.ForEach(Sub(r) r.Selected = True)
         End Sub
     End Class
 
