@@ -164,6 +164,8 @@ Public Class PhotoQueueItem
             _status = value
             OnPropertyChanged(NameOf(Status))
             OnPropertyChanged(NameOf(StatusText))
+            ' ReductionRateText shows a rate only for succeeded rows, so it follows the status too.
+            OnPropertyChanged(NameOf(ReductionRateText))
         End Set
     End Property
 

@@ -152,10 +152,10 @@ Public NotInheritable Class ErrorMessageHelper
         ' ─────────────────────────────────────────────────────
         ' 5) オフライン／ネットワークエラー（クラウド同期フォルダを含む）
         ' ─────────────────────────────────────────────────────
-        If IsOfflineOrNetworkException(inner) OrElse (isUncOrNetwork AndAlso (TypeOf inner Is DirectoryNotFoundException OrElse TypeOf inner Is FileNotFoundException OrElse TypeOf inner Is IOException)) Then
-            ' On a UNC or network-drive path, every IOException lands here, including disk-full
-            ' and path-too-long (PathTooLongException derives from IOException). Those later
-            ' branches are only reached for local paths.
+        If IsOfflineOrNetworkException(inner) OrElse (isUncOrNetwork AndAlso (TypeOf inner Is DirectoryNotFoundException OrElse TypeOf inner Is FileNotFoundException OrElse TypeOf inner Is IOException) AndAlso Not (HasHResult(inner, HrDiskFull) OrElse HasHResult(inner, HrHandleDiskFull) OrElse TypeOf inner Is PathTooLongException)) Then
+            ' On a UNC or network-drive path, every other IOException lands here. Disk-full and
+            ' path-too-long (PathTooLongException derives from IOException) go on to their own
+            ' branches below, as on local paths.
             Dim r As New FriendlyErrorInfo()
             r.Category = ErrorCategory.OfflineOrNetwork
             r.ShortLabel = "オフライン・ネットワーク未接続"

@@ -157,10 +157,13 @@ Public Class FormTests
         MakeImage(Path.Combine(folder, "a.jpg"), 300, 200)
         File.WriteAllText(Path.Combine(folder, "b.jpg"), "not an image")
         Dim rows As New List(Of PhotoQueueItem)
+        Dim notifiedRate As String = "-"
 
         ShowAndRun(Function() New MainForm(),
                    Async Function(form)
                        Await CallPrivate(form, "AddPathsToQueueAsync", New List(Of String) From {folder})
+                       Dim first = DirectCast(DirectCast(form, MainForm).viewQueue.GetRow(0), PhotoQueueItem)
+                       AddHandler first.PropertyChanged, Sub(sender, e) If e.PropertyName = NameOf(PhotoQueueItem.ReductionRateText) Then notifiedRate = first.ReductionRateText
                        Await CallPrivate(form, "StartBatchExecutionAsync")
                        Dim view = DirectCast(form, MainForm).viewQueue
                        rows.Add(DirectCast(view.GetRow(0), PhotoQueueItem))
@@ -171,6 +174,8 @@ Public Class FormTests
         Assert.True(File.Exists(rows(0).OutputPath))
         Assert.Equal(New FileInfo(rows(0).OutputPath).Length, rows(0).OutputFileSizeBytes)
         Assert.Equal(300, rows(0).OutputWidth)
+        Assert.Equal(rows(0).ReductionRateText, notifiedRate)
+        Assert.NotEqual("-", notifiedRate)
         Assert.Equal(PhotoProcessStatus.Failed, rows(1).Status)
         Assert.False(String.IsNullOrEmpty(rows(1).ErrorMessage))
     End Sub
