@@ -10,11 +10,8 @@ Namespace DevExpress.XtraBars
 
     Public Enum BarDockStyle
         None
-        Left
         Top
-        Right
         Bottom
-        Standalone
     End Enum
 
     Public Enum BarCanDockStyle
@@ -28,19 +25,15 @@ Namespace DevExpress.XtraBars
 
     Public Enum BarItemLinkAlignment
         [Default]
-        Left
         Right
     End Enum
 
     Public Enum BarItemPaintStyle
         Standard
-        Caption
         CaptionGlyph
-        CaptionInMenu
     End Enum
 
     Public Enum BarStaticItemSize
-        None
         Content
         Spring
     End Enum
@@ -50,7 +43,7 @@ Namespace DevExpress.XtraBars
             Me.Key = key
         End Sub
 
-        Public ReadOnly Property Key As Keys
+        Friend ReadOnly Property Key As Keys
     End Class
 
     Public Class BarAppearances
@@ -89,7 +82,7 @@ Namespace DevExpress.XtraBars
         End Sub
 
         Public ReadOnly Property Item As BarItem
-        Public ReadOnly Property BeginGroup As Boolean
+        Friend ReadOnly Property BeginGroup As Boolean
     End Class
 
     ''' <summary>One place where an item shows: its ToolStripItem.</summary>

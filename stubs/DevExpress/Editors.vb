@@ -9,7 +9,6 @@ Namespace DevExpress.XtraEditors.Controls
     Public Enum BorderStyles
         [Default]
         NoBorder
-        Simple
     End Enum
 
     Public Enum TextEditStyles
@@ -20,15 +19,11 @@ Namespace DevExpress.XtraEditors.Controls
 
     Public Enum ButtonPredefines
         Combo
-        Ellipsis
-        SpinUp
     End Enum
 
     Public Enum PictureSizeMode
         Clip
-        Stretch
         Zoom
-        Squeeze
     End Enum
 
     Public Class EditorButton
@@ -87,7 +82,7 @@ Namespace DevExpress.XtraEditors.Repository
     Public Class ComboBoxItemCollection
         Inherits System.Collections.ObjectModel.Collection(Of Object)
 
-        Public Event Changed As EventHandler
+        Friend Event Changed As EventHandler
 
         Public Sub AddRange(newItems As Object())
             For Each entry In newItems
@@ -318,7 +313,6 @@ Namespace DevExpress.XtraEditors
     Public Enum LabelAutoSizeMode
         [Default]
         None
-        Horizontal
         Vertical
     End Enum
 
@@ -412,7 +406,7 @@ Namespace DevExpress.XtraEditors
 
         Private Sub UpdateAutoSize()
             Select Case _autoSizeMode
-                Case LabelAutoSizeMode.Default, LabelAutoSizeMode.Horizontal
+                Case LabelAutoSizeMode.Default
                     If Dock = DockStyle.Fill Then Return
                     Size = GetPreferredSize(Size.Empty)
                 Case LabelAutoSizeMode.Vertical
@@ -845,8 +839,7 @@ Namespace DevExpress.XtraEditors
                 Return _box.Image
             End Get
             Set(value As Image)
-                _box.SizeMode = If(Properties.SizeMode = PictureSizeMode.Zoom OrElse Properties.SizeMode = PictureSizeMode.Squeeze, PictureBoxSizeMode.Zoom,
-                                   If(Properties.SizeMode = PictureSizeMode.Stretch, PictureBoxSizeMode.StretchImage, PictureBoxSizeMode.Normal))
+                _box.SizeMode = If(Properties.SizeMode = PictureSizeMode.Zoom, PictureBoxSizeMode.Zoom, PictureBoxSizeMode.Normal)
                 _box.Image = value
                 _box.Invalidate()
             End Set

@@ -87,8 +87,6 @@ End Namespace
 Namespace DevExpress.XtraGrid.Views.Grid
 
     Public Enum GridMenuType
-        User
-        Column
         Row
     End Enum
 

@@ -8,7 +8,6 @@ Namespace DevExpress.XtraLayout.Utils
 
     Public Enum LayoutMode
         Regular
-        Flow
         Table
     End Enum
 

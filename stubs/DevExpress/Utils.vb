@@ -3,7 +3,6 @@ Namespace DevExpress.Utils
 
     Public Enum DefaultBoolean
         [True]
-        [False]
         [Default]
     End Enum
 
@@ -15,27 +14,21 @@ Namespace DevExpress.Utils
 
     Public Enum VertAlignment
         [Default]
-        Top
         Center
-        Bottom
     End Enum
 
     Public Enum Trimming
         [Default]
-        None
         EllipsisCharacter
     End Enum
 
     Public Enum ToolTipType
         [Default]
-        Standard
         SuperTip
     End Enum
 
     Public Enum SvgImageColorizationMode
         [Default]
-        None
-        Full
     End Enum
 
     Public Class AppearanceOptions
@@ -123,7 +116,7 @@ Namespace DevExpress.Utils
             TextOptions = New TextOptions(Me)
         End Sub
 
-        Public Event Changed As EventHandler
+        Friend Event Changed As EventHandler
 
         Public ReadOnly Property Options As AppearanceOptions
         Public ReadOnly Property TextOptions As TextOptions
@@ -163,7 +156,7 @@ Namespace DevExpress.Utils
         End Sub
 
         ''' <summary>Puts the used font and colours on a Windows Forms control.</summary>
-        Public Sub ApplyTo(target As Control)
+        Friend Sub ApplyTo(target As Control)
             If Options.UseFont AndAlso _font IsNot Nothing Then target.Font = _font
             If Options.UseForeColor AndAlso Not _foreColor.IsEmpty Then target.ForeColor = _foreColor
             If Options.UseBackColor AndAlso Not _backColor.IsEmpty Then target.BackColor = _backColor
@@ -182,7 +175,7 @@ Namespace DevExpress.Utils
     Public Class SuperToolTip
         Public ReadOnly Property Items As New List(Of ToolTipItem)
 
-        Public Function ToText() As String
+        Friend Function ToText() As String
             Return String.Join(Environment.NewLine, Items.Select(Function(i) i.Text))
         End Function
     End Class
@@ -231,7 +224,7 @@ Namespace DevExpress.Utils
         Public Property ImageToTextIndent As Integer = -1
 
         ''' <summary>The SVG image drawn at SvgImageSize, or Nothing without one.</summary>
-        Public Function Render() As Image
+        Friend Function Render() As Image
             If SvgImage Is Nothing Then Return Nothing
             Return SvgImage.Render(SvgImageSize)
         End Function
@@ -258,7 +251,7 @@ Namespace DevExpress.Utils.Svg
     ''' rendered as a blank, transparent picture of the requested size.
     ''' </summary>
     Public Class SvgImage
-        Public Function Render(size As Size) As Image
+        Friend Function Render(size As Size) As Image
             Return New Bitmap(Math.Max(1, size.Width), Math.Max(1, size.Height))
         End Function
     End Class

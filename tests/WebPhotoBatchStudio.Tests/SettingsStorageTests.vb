@@ -36,7 +36,7 @@ Public Class SettingsStorageTests
     Public Sub LastSessionRoundTripsInUserDataFolder()
         Assert.StartsWith(UserDataRoot, PresetStorageService.GetUserDataDirectory())
         Dim lastSession = Path.Combine(PresetStorageService.GetUserDataDirectory(), "_last_session.json")
-            File.Delete(lastSession)
+        File.Delete(lastSession)
         Assert.Equal(PresetStorageService.GetBuiltInPresets()(0).PresetName, PresetStorageService.LoadLastSessionOrDefault().PresetName)
 
         PresetStorageService.SaveLastSession(New BatchPreset() With {.PresetName = "前回", .MaxLongEdgePixels = 640})
