@@ -195,16 +195,16 @@ Partial Public Class MainForm
             openDlg.CheckFileExists = True
 
             '前回使ったフォルダを初期表示にする
-            Dim afInitialDir As String = AppSettingsService.ResolveExistingFolder(_appSettings.LastAddFilesFolder, _appSettings.LastAddFolderPath)
-            If Not String.IsNullOrEmpty(afInitialDir) Then
-                openDlg.InitialDirectory = afInitialDir
+            Dim initialFolder As String = AppSettingsService.ResolveExistingFolder(_appSettings.LastAddFilesFolder, _appSettings.LastAddFolderPath)
+            If Not String.IsNullOrEmpty(initialFolder) Then
+                openDlg.InitialDirectory = initialFolder
             End If
 
             If openDlg.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK AndAlso openDlg.FileNames.Length > 0 Then
                 '選択した最初のファイルの親フォルダを記録
-                Dim afFolder As String = System.IO.Path.GetDirectoryName(openDlg.FileNames(0))
-                If Not String.IsNullOrWhiteSpace(afFolder) Then
-                    _appSettings.LastAddFilesFolder = afFolder
+                Dim selectedFolder As String = System.IO.Path.GetDirectoryName(openDlg.FileNames(0))
+                If Not String.IsNullOrWhiteSpace(selectedFolder) Then
+                    _appSettings.LastAddFilesFolder = selectedFolder
                     AppSettingsService.Save(_appSettings)
                 End If
                 Await AddPathsToQueueAsync(openDlg.FileNames)

@@ -142,18 +142,18 @@ Partial Public Class MainForm
     Private Shared Sub SetRichTooltip(ByVal ctrl As DevExpress.XtraEditors.BaseControl, ByVal title As String, ByVal body As String)
         If ctrl Is Nothing Then Return
         ' Each call builds a new tooltip, which replaces any tooltip set before.
-        Dim stt As New SuperToolTip()
-        stt.Items.Add(New ToolTipTitleItem() With {.Text = title})
-        stt.Items.Add(New ToolTipItem() With {.Text = body})
-        ctrl.SuperTip = stt
+        Dim tip As New SuperToolTip()
+        tip.Items.Add(New ToolTipTitleItem() With {.Text = title})
+        tip.Items.Add(New ToolTipItem() With {.Text = body})
+        ctrl.SuperTip = tip
     End Sub
 
     Private Shared Sub SetRichTooltip(ByVal item As BarItem, ByVal title As String, ByVal body As String)
         If item Is Nothing Then Return
-        Dim stt As New SuperToolTip()
-        stt.Items.Add(New ToolTipTitleItem() With {.Text = title})
-        stt.Items.Add(New ToolTipItem() With {.Text = body})
-        item.SuperTip = stt
+        Dim tip As New SuperToolTip()
+        tip.Items.Add(New ToolTipTitleItem() With {.Text = title})
+        tip.Items.Add(New ToolTipItem() With {.Text = body})
+        item.SuperTip = tip
     End Sub
 
 #End Region
@@ -224,8 +224,8 @@ Partial Public Class MainForm
         trkBrightFoodIntensity.MaximumSize = New Size(0, trkHeight + 2)
 
         ' 左ペインの横幅の最大制限（250 * scale）を設定
-        Dim leftMax As Integer = CInt(Math.Round(250.0F * scale))
-        Dim leftMin As Integer = CInt(Math.Round(210.0F * scale))
+        Dim leftMax As Integer = CInt(Math.Round(LeftPaneLogicalMaxWidth * scale))
+        Dim leftMin As Integer = CInt(Math.Round(LeftPaneLogicalMinWidth * scale))
         ' The right pane's minimum scales at most by 1.35, so high DPI does not crowd out the left
         ' pane. Example at 144 DPI (scale 1.5): 520 × 1.35 = 702, while leftMin is 315 and leftMax
         ' is 375.
@@ -242,11 +242,11 @@ Partial Public Class MainForm
 
         ' 表示モードラジオボタンの各選択肢の表示幅をスケール計算した上で固定
         Using g As System.Drawing.Graphics = Me.CreateGraphics()
-            Dim ff As System.Drawing.Font = rgPreviewMode.Font
+            Dim captionFont As System.Drawing.Font = rgPreviewMode.Font
             Dim choices() As String = {"並べて比較", "加工後のみ", "加工前のみ"}
             Dim maxW As Integer = 0
             For Each s As String In choices
-                Dim sz As System.Drawing.Size = System.Windows.Forms.TextRenderer.MeasureText(g, s, ff)
+                Dim sz As System.Drawing.Size = System.Windows.Forms.TextRenderer.MeasureText(g, s, captionFont)
                 If sz.Width > maxW Then maxW = sz.Width
             Next
 
@@ -275,7 +275,7 @@ Partial Public Class MainForm
             Dim scale As Single = Math.Max(1.0F, Me.DeviceDpi / 96.0F)
             ' The cap is the smaller of 250 × scale and the width left after the right pane's
             ' minimum and the splitter bar, so the right pane always keeps its minimum.
-            Dim maxW As Integer = Math.Min(CInt(Math.Round(250.0F * scale)), splitMain.Width - splitMain.Panel2MinSize - splitMain.SplitterWidth)
+            Dim maxW As Integer = Math.Min(CInt(Math.Round(LeftPaneLogicalMaxWidth * scale)), splitMain.Width - splitMain.Panel2MinSize - splitMain.SplitterWidth)
             ' This only narrows the left pane and never widens it. It is skipped when the cap
             ' falls below Panel1MinSize, because that cap could not be applied.
             If maxW >= splitMain.Panel1MinSize AndAlso splitMain.SplitterDistance > maxW Then
@@ -303,8 +303,8 @@ Partial Public Class MainForm
         Try
             Dim scale As Single = Math.Max(1.0F, Me.DeviceDpi / 96.0F)
             If splitMain.Width > splitMain.Panel1MinSize + splitMain.Panel2MinSize + 20 Then
-                Dim defL As Integer = CInt(Math.Round(244.0F * scale))
-                Dim maxL As Integer = CInt(Math.Round(250.0F * scale))
+                Dim defL As Integer = CInt(Math.Round(LeftPaneLogicalWidth * scale))
+                Dim maxL As Integer = CInt(Math.Round(LeftPaneLogicalMaxWidth * scale))
                 Dim newL As Integer = defL
                 If settings.HasWindowBounds Then
                     ' The saved ratio is applied only when window bounds were saved, then capped

@@ -11,9 +11,6 @@ Imports WebPhotoBatchStudio.Services
 Partial Public Class MainForm
     Inherits DevExpress.XtraEditors.XtraForm
 
-#Region " Status Colors "
-#End Region
-
 #Region " Front Settings Panel Events "
 
     Private Sub repPresetCombo_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles repPresetCombo.SelectedIndexChanged
@@ -92,9 +89,9 @@ Partial Public Class MainForm
                     Dim loaded As BatchPreset = PresetStorageService.LoadFromFile(openDialog.FileName)
                     ' GetDirectoryName can return Nothing or empty, for example for a root path.
                     ' In that case the last folder is not updated.
-                    Dim pResDir As String = Path.GetDirectoryName(openDialog.FileName)
-                    If Not String.IsNullOrWhiteSpace(pResDir) Then
-                        _appSettings.LastPresetFolder = pResDir
+                    Dim presetFolder As String = Path.GetDirectoryName(openDialog.FileName)
+                    If Not String.IsNullOrWhiteSpace(presetFolder) Then
+                        _appSettings.LastPresetFolder = presetFolder
                         AppSettingsService.Save(_appSettings)
                     End If
 
@@ -128,9 +125,9 @@ Partial Public Class MainForm
             If saveDialog.ShowDialog(Me) = DialogResult.OK Then
                 Try
                     PresetStorageService.SaveToFile(_currentPreset, saveDialog.FileName)
-                    Dim pResDir As String = Path.GetDirectoryName(saveDialog.FileName)
-                    If Not String.IsNullOrWhiteSpace(pResDir) Then
-                        _appSettings.LastPresetFolder = pResDir
+                    Dim presetFolder As String = Path.GetDirectoryName(saveDialog.FileName)
+                    If Not String.IsNullOrWhiteSpace(presetFolder) Then
+                        _appSettings.LastPresetFolder = presetFolder
                         AppSettingsService.Save(_appSettings)
                     End If
                     RefreshPresetCatalog(_currentPreset.PresetName)
@@ -355,12 +352,12 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub viewQueue_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles viewQueue.DoubleClick
-        Dim mouseE = TryCast(e, DevExpress.Utils.DXMouseEventArgs)
-        If mouseE IsNot Nothing Then
-            Dim hi = viewQueue.CalcHitInfo(mouseE.Location)
+        Dim mouseArgs = TryCast(e, DevExpress.Utils.DXMouseEventArgs)
+        If mouseArgs IsNot Nothing Then
+            Dim hitInfo = viewQueue.CalcHitInfo(mouseArgs.Location)
             ' Only when mouse coordinates are available, double clicks outside a data row
             ' (headers, empty area) are ignored. Other event args fall through to the focused row.
-            If Not hi.InRow AndAlso Not hi.InRowCell Then Return
+            If Not hitInfo.InRow AndAlso Not hitInfo.InRowCell Then Return
         End If
         Dim selected As PhotoQueueItem = TryCast(viewQueue.GetFocusedRow(), PhotoQueueItem)
         If selected IsNot Nothing Then

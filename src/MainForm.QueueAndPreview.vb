@@ -46,7 +46,7 @@ Partial Public Class MainForm
         Dim existingSourcePaths As List(Of String) = _queueItems.Select(Function(x) x.SourcePath).ToList()
         Dim includeSubfolders As Boolean = _currentPreset.IncludeSubfoldersOnDrop
         ' Calculate expected subfolder name for filtering
-        Dim previewSubFolderName As String = FileRenameService.SanitizeFileNameSegment(_currentPreset.SubFolderName, "web_optimized")
+        Dim skipSubFolderName As String = FileRenameService.SanitizeFileNameSegment(_currentPreset.SubFolderName, "web_optimized")
         ' An empty string stands for "no custom output folder" when the preset uses any other
         ' output mode.
         Dim targetOutputFolder As String = If(_currentPreset.OutputFolderMode = OutputFolderMode.CustomFolder, _currentPreset.CustomOutputFolder, String.Empty)
@@ -59,7 +59,7 @@ Partial Public Class MainForm
         UpdateActionEnableStates()
 
         Try
-            Dim report As ImageBatchService.PhotoLoadReport = Await _batchService.LoadPhotoItemsWithReportAsync(paths, existingSourcePaths, includeSubfolders, token, previewSubFolderName, targetOutputFolder)
+            Dim report As ImageBatchService.PhotoLoadReport = Await _batchService.LoadPhotoItemsWithReportAsync(paths, existingSourcePaths, includeSubfolders, token, skipSubFolderName, targetOutputFolder)
 
             ' Final dedup: skip items whose SourcePath already exists in the queue.
             ' This covers concurrent loads that both passed the pre-load filter,

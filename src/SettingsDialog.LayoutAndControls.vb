@@ -137,17 +137,17 @@ Partial Public Class SettingsDialog
     ' 補正グループ（色味の調整）を2列に統合する
     Private Sub ArrangeColorTuneAsTwoColumns()
         grpColorTune.LayoutMode = DevExpress.XtraLayout.Utils.LayoutMode.Table
-        Dim t = grpColorTune.OptionsTableLayoutGroup
-        t.ShrinkEmptyAutoSizeDefinition = DevExpress.Utils.DefaultBoolean.True
+        Dim options = grpColorTune.OptionsTableLayoutGroup
+        options.ShrinkEmptyAutoSizeDefinition = DevExpress.Utils.DefaultBoolean.True
         ' Together with ShrinkEmptyAutoSizeDefinition, a zero default length lets AutoSize rows
         ' with nothing visible collapse to nothing.
-        t.AutoSizeDefaultDefinitionLength = 0
-        t.ColumnDefinitions.Clear()
-        t.ColumnDefinitions.Add(New DevExpress.XtraLayout.ColumnDefinition() With {.SizeType = System.Windows.Forms.SizeType.Percent, .Width = 50.0})
-        t.ColumnDefinitions.Add(New DevExpress.XtraLayout.ColumnDefinition() With {.SizeType = System.Windows.Forms.SizeType.Percent, .Width = 50.0})
-        t.RowDefinitions.Clear()
+        options.AutoSizeDefaultDefinitionLength = 0
+        options.ColumnDefinitions.Clear()
+        options.ColumnDefinitions.Add(New DevExpress.XtraLayout.ColumnDefinition() With {.SizeType = System.Windows.Forms.SizeType.Percent, .Width = 50.0})
+        options.ColumnDefinitions.Add(New DevExpress.XtraLayout.ColumnDefinition() With {.SizeType = System.Windows.Forms.SizeType.Percent, .Width = 50.0})
+        options.RowDefinitions.Clear()
         For r = 0 To 4
-            t.RowDefinitions.Add(New DevExpress.XtraLayout.RowDefinition() With {.SizeType = System.Windows.Forms.SizeType.AutoSize, .Height = 24.0})
+            options.RowDefinitions.Add(New DevExpress.XtraLayout.RowDefinition() With {.SizeType = System.Windows.Forms.SizeType.AutoSize, .Height = 24.0})
         Next
         ' The table has five rows: the note spans both columns in row 0, then each label row sits
         ' above its trackbar row, with two settings per row.
@@ -169,18 +169,18 @@ Partial Public Class SettingsDialog
                                                   ByVal lastRowFillsRest As Boolean,
                                                   ByVal ParamArray items As DevExpress.XtraLayout.BaseLayoutItem())
         group.LayoutMode = DevExpress.XtraLayout.Utils.LayoutMode.Table
-        Dim t = group.OptionsTableLayoutGroup
-        t.ShrinkEmptyAutoSizeDefinition = DevExpress.Utils.DefaultBoolean.True
-        t.AutoSizeDefaultDefinitionLength = 0
-        t.ColumnDefinitions.Clear()
-        t.ColumnDefinitions.Add(New DevExpress.XtraLayout.ColumnDefinition() With {.SizeType = System.Windows.Forms.SizeType.Percent, .Width = 100.0})
-        t.RowDefinitions.Clear()
+        Dim options = group.OptionsTableLayoutGroup
+        options.ShrinkEmptyAutoSizeDefinition = DevExpress.Utils.DefaultBoolean.True
+        options.AutoSizeDefaultDefinitionLength = 0
+        options.ColumnDefinitions.Clear()
+        options.ColumnDefinitions.Add(New DevExpress.XtraLayout.ColumnDefinition() With {.SizeType = System.Windows.Forms.SizeType.Percent, .Width = 100.0})
+        options.RowDefinitions.Clear()
         For i = 0 To items.Length - 1
             ' When lastRowFillsRest is set, only the final item gets a 100% row that absorbs the
             ' leftover height. The other rows size to their content. Row order follows the order
             ' of the items passed in.
             Dim fill = lastRowFillsRest AndAlso i = items.Length - 1
-            t.RowDefinitions.Add(New DevExpress.XtraLayout.RowDefinition() With {
+            options.RowDefinitions.Add(New DevExpress.XtraLayout.RowDefinition() With {
                 .SizeType = If(fill, System.Windows.Forms.SizeType.Percent, System.Windows.Forms.SizeType.AutoSize),
                 .Height = If(fill, 100.0, 24.0)})
             items(i).OptionsTableLayoutItem.RowIndex = i
@@ -197,14 +197,14 @@ Partial Public Class SettingsDialog
             Dim r = li.OptionsTableLayoutItem.RowIndex
             ' Items whose row index has no definition are skipped instead of throwing.
             If r < 0 OrElse r >= defs.Count Then Continue For
-            Dim rd = defs(r)
+            Dim rowDefinition = defs(r)
             ' Percent rows are the filler rows that take the remaining height, so they stay
             ' visible whatever their item does.
-            If rd.SizeType = System.Windows.Forms.SizeType.Percent Then Continue For
+            If rowDefinition.SizeType = System.Windows.Forms.SizeType.Percent Then Continue For
             ' A row counts as visible unless its item is Never or OnlyInCustomization shown.
             Dim want = li.Visibility <> DevExpress.XtraLayout.Utils.LayoutVisibility.Never AndAlso li.Visibility <> DevExpress.XtraLayout.Utils.LayoutVisibility.OnlyInCustomization
             ' The row is written only when its state actually changes.
-            If rd.Visible <> want Then rd.Visible = want
+            If rowDefinition.Visible <> want Then rowDefinition.Visible = want
         Next
     End Sub
 
@@ -214,19 +214,19 @@ Partial Public Class SettingsDialog
             tblWatermarkTextStyle, tblLogoPicker, tblResizeDetail,
             tblRenameDetail, tblCustomOutput
         }
-        For Each t In panels
-            If t Is Nothing Then Continue For
+        For Each panel In panels
+            If panel Is Nothing Then Continue For
             ' The old limits are cleared first so the preferred height is measured unconstrained,
             ' not clamped to the previously pinned size.
-            t.MinimumSize = Size.Empty
-            t.MaximumSize = Size.Empty
+            panel.MinimumSize = Size.Empty
+            panel.MaximumSize = Size.Empty
             ' The proposed width is at least 1 so a panel that has not been laid out yet still
             ' gets measured.
-            Dim h = t.GetPreferredSize(New Size(Math.Max(1, t.Width), 0)).Height
+            Dim h = panel.GetPreferredSize(New Size(Math.Max(1, panel.Width), 0)).Height
             ' A zero height leaves the panel without limits instead of pinning it to nothing.
             If h > 0 Then
-                t.MinimumSize = New Size(0, h)
-                t.MaximumSize = New Size(0, h)
+                panel.MinimumSize = New Size(0, h)
+                panel.MaximumSize = New Size(0, h)
             End If
         Next
     End Sub

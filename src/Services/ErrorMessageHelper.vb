@@ -96,13 +96,13 @@ Public NotInheritable Class ErrorMessageHelper
             ' Checked first and against the outer exception, walking its whole chain, because a
             ' missing assembly surfaces as FileNotFoundException and would otherwise be reported
             ' as NotFound.
-            Dim r02 As New FriendlyErrorInfo()
-            r02.Category = ErrorCategory.NativeLibraryLoad
-            r02.ShortLabel = "処理プログラムを読み込めません（libs フォルダーを確認）"
-            r02.DetailedMessage = $"必要な処理プログラムを読み込めなかったため、{actionLabel}を実行できませんでした。{Environment.NewLine}" &
+            Dim info As New FriendlyErrorInfo()
+            info.Category = ErrorCategory.NativeLibraryLoad
+            info.ShortLabel = "処理プログラムを読み込めません（libs フォルダーを確認）"
+            info.DetailedMessage = $"必要な処理プログラムを読み込めなかったため、{actionLabel}を実行できませんでした。{Environment.NewLine}" &
                 "・配布ZIPをすべて展開し、本ソフトと同じフォルダーに libs フォルダーがあるか確認してください（実行ファイルだけを別の場所へコピーすると動作しません）。" & Environment.NewLine &
                 "・セキュリティソフトが libs フォルダー内のファイルを隔離していないか確認するか、配布ページ（https://download.example/freesoft/）から最新版を取得し直してください。"
-            Return r02
+            Return info
         End If
 
         ' ─────────────────────────────────────────────────────
@@ -112,13 +112,13 @@ Public NotInheritable Class ErrorMessageHelper
            OrElse (inner IsNot Nothing AndAlso inner.Message IsNot Nothing AndAlso inner.Message.IndexOf("allocate pixels", StringComparison.OrdinalIgnoreCase) >= 0) Then
             ' Also reached when a message mentions "allocate pixels", which covers allocation
             ' failures not raised as OutOfMemoryException.
-            Dim r01 As New FriendlyErrorInfo()
-            r01.Category = ErrorCategory.OutOfMemory
-            r01.ShortLabel = "メモリ不足（画像が大きすぎます）"
-            r01.DetailedMessage = $"{pathDisplay}の{actionLabel}に必要なメモリを確保できませんでした。{Environment.NewLine}" &
+            Dim info As New FriendlyErrorInfo()
+            info.Category = ErrorCategory.OutOfMemory
+            info.ShortLabel = "メモリ不足（画像が大きすぎます）"
+            info.DetailedMessage = $"{pathDisplay}の{actionLabel}に必要なメモリを確保できませんでした。{Environment.NewLine}" &
                 "・他のアプリを閉じてから再実行するか、一度に処理する枚数を減らしてください。" & Environment.NewLine &
                 "・非常に大きな画像（パノラマ写真など）は、あらかじめ縮小してから投入してください。"
-            Return r01
+            Return info
         End If
 
         ' ─────────────────────────────────────────────────────
@@ -126,13 +126,13 @@ Public NotInheritable Class ErrorMessageHelper
         '    ※FileInUse より先に評価しないと、セキュリティプログラムによるアクセスブロックが「他アプリ使用中」に誤分類されるため。
         ' ─────────────────────────────────────────────────────
         If TypeOf inner Is UnauthorizedAccessException OrElse TypeOf inner Is Security.SecurityException OrElse HasHResult(inner, HrAccessDenied) OrElse HasHResult(inner, HrNetworkAccessDenied) Then
-            Dim r3 As New FriendlyErrorInfo()
-            r3.Category = ErrorCategory.AccessDenied
-            r3.ShortLabel = "権限不足（書き込み/読取不可）"
-            r3.DetailedMessage = $"{pathDisplay}の{actionLabel}に必要なアクセス権限がありません。{Environment.NewLine}" &
+            Dim info As New FriendlyErrorInfo()
+            info.Category = ErrorCategory.AccessDenied
+            info.ShortLabel = "権限不足（書き込み/読取不可）"
+            info.DetailedMessage = $"{pathDisplay}の{actionLabel}に必要なアクセス権限がありません。{Environment.NewLine}" &
                 "・読み取り専用フォルダや保護領域（Program Files 等）が指定されている可能性があります。" & Environment.NewLine &
                 "・Windowsセキュリティの「制御されたフォルダーアクセス」でブロックされていないか確認し、デスクトップやドキュメントなど書き込み可能なフォルダを選択してください。"
-            Return r3
+            Return info
         End If
 
         ' ─────────────────────────────────────────────────────
@@ -156,16 +156,16 @@ Public NotInheritable Class ErrorMessageHelper
             ' On a UNC or network-drive path, every other IOException lands here. Disk-full and
             ' path-too-long (PathTooLongException derives from IOException) go on to their own
             ' branches below, as on local paths.
-            Dim r As New FriendlyErrorInfo()
-            r.Category = ErrorCategory.OfflineOrNetwork
-            r.ShortLabel = "オフライン・ネットワーク未接続"
+            Dim info As New FriendlyErrorInfo()
+            info.Category = ErrorCategory.OfflineOrNetwork
+            info.ShortLabel = "オフライン・ネットワーク未接続"
             Dim statusLine As String = If(isOffline,
                                           "現在PCがオフライン状態です。インターネットまたは社内ネットワークへ接続してください。",
                                           "ネットワークドライブの接続状態、または OneDrive / Dropbox の同期状態を確認してください。")
-            r.DetailedMessage = $"{pathDisplay}はネットワーク上またはクラウド上のファイルのため、オフライン／未接続状態では{actionLabel}できません。{Environment.NewLine}" &
+            info.DetailedMessage = $"{pathDisplay}はネットワーク上またはクラウド上のファイルのため、オフライン／未接続状態では{actionLabel}できません。{Environment.NewLine}" &
                 $"・{statusLine}{Environment.NewLine}" &
                 "・ファイルをPCローカル（デスクトップ等）へコピーしてから実行すると安定して処理できます。"
-            Return r
+            Return info
         End If
 
         ' ─────────────────────────────────────────────────────
@@ -309,8 +309,8 @@ Public NotInheritable Class ErrorMessageHelper
             ' Only drive-letter roots such as "C:\" are probed. Relative paths and other root
             ' forms fall through to False.
             If Not String.IsNullOrWhiteSpace(root) AndAlso root.Length >= 2 AndAlso root(1) = ":"c Then
-                Dim dring As New IO.DriveInfo(root)
-                Return dring.DriveType = IO.DriveType.Network
+                Dim drive As New IO.DriveInfo(root)
+                Return drive.DriveType = IO.DriveType.Network
             End If
         Catch
             ' 無効なパスの場合などは無視
@@ -385,21 +385,21 @@ Public NotInheritable Class ErrorMessageHelper
         While ex IsNot Nothing
             If TypeOf ex Is DllNotFoundException OrElse TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is BadImageFormatException Then Return True
             If TypeOf ex Is TypeInitializationException Then
-                Dim str As String = DirectCast(ex, TypeInitializationException).TypeName
+                Dim typeName As String = DirectCast(ex, TypeInitializationException).TypeName
                 ' Only type initializers of SkiaSharp types count. Other
                 ' TypeInitializationExceptions keep walking the chain.
-                If Not String.IsNullOrEmpty(str) AndAlso str.StartsWith("SkiaSharp", StringComparison.Ordinal) Then Return True
+                If Not String.IsNullOrEmpty(typeName) AndAlso typeName.StartsWith("SkiaSharp", StringComparison.Ordinal) Then Return True
             End If
             If TypeOf ex Is FileNotFoundException Then
-                Dim fnf_filename As String = DirectCast(ex, FileNotFoundException).FileName
+                Dim fileName As String = DirectCast(ex, FileNotFoundException).FileName
                 ' An assembly load failure names the assembly as a display name containing ",
                 ' Version=". An ordinary missing file path has no such part, so it is not mistaken
                 ' for an engine failure.
-                If Not String.IsNullOrEmpty(fnf_filename) AndAlso fnf_filename.IndexOf(", Version=", StringComparison.OrdinalIgnoreCase) >= 0 Then Return True
+                If Not String.IsNullOrEmpty(fileName) AndAlso fileName.IndexOf(", Version=", StringComparison.OrdinalIgnoreCase) >= 0 Then Return True
             End If
             If TypeOf ex Is FileLoadException Then
-                Dim flex_filename As String = DirectCast(ex, FileLoadException).FileName
-                If Not String.IsNullOrEmpty(flex_filename) AndAlso flex_filename.IndexOf(", Version=", StringComparison.OrdinalIgnoreCase) >= 0 Then Return True
+                Dim fileName As String = DirectCast(ex, FileLoadException).FileName
+                If Not String.IsNullOrEmpty(fileName) AndAlso fileName.IndexOf(", Version=", StringComparison.OrdinalIgnoreCase) >= 0 Then Return True
             End If
             ' Catches native load failures reported under other exception types, as long as the
             ' message mentions the native library name.

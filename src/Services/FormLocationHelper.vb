@@ -77,9 +77,9 @@ Namespace Services
             If settings IsNot Nothing AndAlso settings.HasWindowBounds Then
                 ' Flagged values are logical and get scaled up, so 1000 becomes 1500 at a scale of
                 ' 1.5. Unflagged values are used as stored.
-                Dim logicalWidth = If(settings.WindowBoundsAreLogical96, CInt(Math.Round(settings.WindowWidth * scale)), settings.WindowWidth)
-                Dim logicalHeight = If(settings.WindowBoundsAreLogical96, CInt(Math.Round(settings.WindowHeight * scale)), settings.WindowHeight)
-                Dim bounds = FormLocationAdjustment(New Rectangle(settings.WindowLeft, settings.WindowTop, logicalWidth, logicalHeight), mainForm.MinimumSize)
+                Dim scaledWidth = If(settings.WindowBoundsAreLogical96, CInt(Math.Round(settings.WindowWidth * scale)), settings.WindowWidth)
+                Dim scaledHeight = If(settings.WindowBoundsAreLogical96, CInt(Math.Round(settings.WindowHeight * scale)), settings.WindowHeight)
+                Dim bounds = FormLocationAdjustment(New Rectangle(settings.WindowLeft, settings.WindowTop, scaledWidth, scaledHeight), mainForm.MinimumSize)
 
                 ' A manual start position keeps Windows Forms from replacing the assigned bounds
                 ' with its default placement.

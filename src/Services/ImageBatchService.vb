@@ -508,7 +508,7 @@ Public Class ImageBatchService
                     ' section at once.
                     workerTasks.Add(Task.Run(Async Function() As Task
                                                  Dim permitAcquired As Boolean = False
-                                                 Dim stageName As String = singleJob.SourcePath
+                                                 Dim targetPath As String = singleJob.SourcePath
                                                  Dim actionName As String = "画像の読み込み・変換"
 
                                                  Try
@@ -566,7 +566,7 @@ Public Class ImageBatchService
                                                          Using processed = SkiaImageProcessor.ProcessImage(singleJob.SourcePath, presetClone, False, workerWatermarkLogo)
                                                              ct.ThrowIfCancellationRequested()
 
-                                                             stageName = singleJob.OutputPath
+                                                             targetPath = singleJob.OutputPath
                                                              actionName = "ファイルの書き出し"
                                                              ' From here on, a failure is reported against the
                                                              ' output path and the write action instead of the
@@ -622,7 +622,7 @@ Public Class ImageBatchService
                                                  Catch ex As Exception
                                                      Interlocked.Increment(failedCount)
                                                      Dim failedCompleted As Integer = Interlocked.Increment(completedCount)
-                                                     Dim failure As ErrorMessageHelper.FriendlyErrorInfo = ErrorMessageHelper.Analyze(ex, stageName, actionName)
+                                                     Dim failure As ErrorMessageHelper.FriendlyErrorInfo = ErrorMessageHelper.Analyze(ex, targetPath, actionName)
 
                                                      SyncLock errorLogLock
                                                          summary.ErrorMessages.Add($"{singleJob.FileName}: {failure.ShortLabel}")

@@ -361,29 +361,29 @@ Namespace Services
             Dim ptr As IntPtr = bitmap.GetPixels()
             Marshal.Copy(ptr, pixels, 0, byteCount)
 
-            Dim i2 As Integer = 0
-            While i2 < byteCount
-                Dim alpha As Byte = pixels(i2 + 3)
+            Dim byteIndex As Integer = 0
+            While byteIndex < byteCount
+                Dim alpha As Byte = pixels(byteIndex + 3)
                 ' A fully transparent premultiplied pixel has zero colour, so it is left as is.
                 ' This also avoids dividing by alpha 0.
                 If alpha = 0 Then
-                    i2 += 4
+                    byteIndex += 4
                     Continue While
                 End If
 
                 Dim r As Double, g As Double, b As Double
                 Dim rgbScale As Double = 1.0
                 If alpha = 255 Then
-                    b = pixels(i2) / 255.0
-                    g = pixels(i2 + 1) / 255.0
-                    r = pixels(i2 + 2) / 255.0
+                    b = pixels(byteIndex) / 255.0
+                    g = pixels(byteIndex + 1) / 255.0
+                    r = pixels(byteIndex + 2) / 255.0
                 Else
                     ' Converts premultiplied channels to straight colour before adjusting. They
                     ' are multiplied back by alpha when written at the end.
                     rgbScale = 255.0 / alpha
-                    b = Clamp01(pixels(i2) * rgbScale / 255.0)
-                    g = Clamp01(pixels(i2 + 1) * rgbScale / 255.0)
-                    r = Clamp01(pixels(i2 + 2) * rgbScale / 255.0)
+                    b = Clamp01(pixels(byteIndex) * rgbScale / 255.0)
+                    g = Clamp01(pixels(byteIndex + 1) * rgbScale / 255.0)
+                    r = Clamp01(pixels(byteIndex + 2) * rgbScale / 255.0)
                 End If
 
                 If shadowLiftRatio > 0.001 OrElse Math.Abs(brightnessAmount) > 0.001 Then
@@ -430,16 +430,16 @@ Namespace Services
                 End If
 
                 If alpha = 255 Then
-                    pixels(i2) = ToByte(b * 255.0)
-                    pixels(i2 + 1) = ToByte(g * 255.0)
-                    pixels(i2 + 2) = ToByte(r * 255.0)
+                    pixels(byteIndex) = ToByte(b * 255.0)
+                    pixels(byteIndex + 1) = ToByte(g * 255.0)
+                    pixels(byteIndex + 2) = ToByte(r * 255.0)
                 Else
                     Dim alphaRatio As Double = alpha / 255.0
-                    pixels(i2) = ToByte(b * alphaRatio * 255.0)
-                    pixels(i2 + 1) = ToByte(g * alphaRatio * 255.0)
-                    pixels(i2 + 2) = ToByte(r * alphaRatio * 255.0)
+                    pixels(byteIndex) = ToByte(b * alphaRatio * 255.0)
+                    pixels(byteIndex + 1) = ToByte(g * alphaRatio * 255.0)
+                    pixels(byteIndex + 2) = ToByte(r * alphaRatio * 255.0)
                 End If
-                i2 += 4
+                byteIndex += 4
             End While
 
             ' The edited bytes are written back into the bitmap's own pixel memory, so the change
@@ -578,12 +578,12 @@ Namespace Services
                                 SKColors.Black)
                             ' The drawing order is offset drop shadow, then stroke, then fill. The
                             ' fill is drawn last so it covers the inner half of the stroke.
-                            Using strokePaint As New SKPaint()
-                                strokePaint.IsAntialias = True
-                                strokePaint.Style = SKPaintStyle.Fill
-                                strokePaint.Color = New SKColor(outlineColor.Red, outlineColor.Green, outlineColor.Blue, CByte(Math.Round(outlineAlpha * 0.55)))
+                            Using shadowPaint As New SKPaint()
+                                shadowPaint.IsAntialias = True
+                                shadowPaint.Style = SKPaintStyle.Fill
+                                shadowPaint.Color = New SKColor(outlineColor.Red, outlineColor.Green, outlineColor.Blue, CByte(Math.Round(outlineAlpha * 0.55)))
                                 Dim shadowOffset As Single = Math.Max(1.2F, font.Size * 0.055F)
-                                canvas.DrawText(text, topLeft.X + shadowOffset, baselineY + shadowOffset, SKTextAlign.Left, font, strokePaint)
+                                canvas.DrawText(text, topLeft.X + shadowOffset, baselineY + shadowOffset, SKTextAlign.Left, font, shadowPaint)
                             End Using
                             Using strokePaint As New SKPaint()
                                 strokePaint.IsAntialias = True
