@@ -24,7 +24,7 @@ Public Class AboutForm
         End If
 
         picLogo.SvgImage = SvgIconProvider.GetIcon("AppLogo")
-        CType(btnCheckUpdates.ImageOptions, ImageCollectionImageOptions).SvgImage = SvgIconProvider.GetIcon("CheckUpdate")
+        btnCheckUpdates.ImageOptions.SvgImage = SvgIconProvider.GetIcon("CheckUpdate")
         btnCheckUpdates.ImageOptions.SvgImageSize = New Size(16, 16)
         btnCheckUpdates.ImageOptions.SvgImageColorizationMode =
             DevExpress.Utils.SvgImageColorizationMode.Default

@@ -1,7 +1,6 @@
 Imports System.ComponentModel
 Imports System.Drawing.Imaging
 Imports System.IO
-Imports DevExpress.Utils.Drawing
 Imports DevExpress.XtraEditors
 Imports DevExpress.XtraGrid.Views.Grid
 Imports WebPhotoBatchStudio.Models
@@ -9,10 +8,6 @@ Imports WebPhotoBatchStudio.Services
 
 Partial Public Class MainForm
     Inherits DevExpress.XtraEditors.XtraForm
-
-#Region "フィールド宣言"
-
-#End Region
 
 #Region "コンテキストメニューの状態更新"
 

@@ -169,12 +169,4 @@ Partial Public Class SettingsDialog
         End Try
     End Sub
 
-    '仮補正
-
-    'プライバシー／ウォーターマーク
-
-#Region "透かし詳細パネル（Designer 管理）"
-
-#End Region
-
 End Class

@@ -48,8 +48,6 @@ Partial Public Class SettingsDialog
     Friend WithEvents grpPrivacy As DevExpress.XtraLayout.LayoutControlGroup
     Friend WithEvents grpWatermarkDetail As DevExpress.XtraLayout.LayoutControlGroup
 
-    ' Output & Rename
-
 #End Region
 
 #Region "Layout Items"
@@ -108,27 +106,6 @@ Partial Public Class SettingsDialog
 
     Friend WithEvents cboWatermarkMode As DevExpress.XtraEditors.ComboBoxEdit
 
-    ' Inner: [Label: Warna] + ColorPickEdit
-
-    ' Inner: [TextEdit Path] + [Button Browse]
-
-#End Region
-
-#Region "Output Controls"
-
-
-    ' Inner: [SpinEdit Px] + [Label "px (longest edge)"] + [CheckEdit Do Not Upscale]
-
-    ' Inner: [Sep] [Digits] [Start] + [Sample]
-
-    ' Inner: [TextEdit Path] + [Button Browse]
-
-    ' Output tab layout items
-
-#End Region
-
-#Region "Footer"
-    ' --- Footer panel dan tombol bawah ---
 #End Region
 
     ''' <summary>
