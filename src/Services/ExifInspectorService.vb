@@ -114,52 +114,52 @@ Namespace Services
         ''' </summary>
         Private Shared Sub InspectGdiExifProperties(filePath As String, info As ImageMetadataInfo)
             Try
-                    ' Read through the path: GDI+ on Mono fills property items only for images
-                    ' loaded from a file, never from a stream.
-                    Using img As Image = Image.FromFile(filePath)
-                        Dim propIds() As Integer = img.PropertyIdList
-                        If propIds Is Nothing OrElse propIds.Length = 0 Then
-                            Return
-                        End If
+                ' Read through the path: GDI+ on Mono fills property items only for images
+                ' loaded from a file, never from a stream.
+                Using img As Image = Image.FromFile(filePath)
+                    Dim propIds() As Integer = img.PropertyIdList
+                    If propIds Is Nothing OrElse propIds.Length = 0 Then
+                        Return
+                    End If
 
-                        Dim idSet As New HashSet(Of Integer)(propIds)
+                    Dim idSet As New HashSet(Of Integer)(propIds)
 
-                        ' GPS判定: GPS関連タグからの推定
-                        If idSet.Contains(TagGpsLatitude) OrElse
-                           idSet.Contains(TagGpsLongitude) OrElse
-                           idSet.Contains(TagGpsLatitudeRef) OrElse
-                           idSet.Contains(TagGpsLongitudeRef) OrElse
-                           idSet.Contains(TagGpsIfd) Then
-                            info.HasGpsMetadata = True
-                            info.HasExifMetadata = True
-                        End If
+                    ' GPS判定: GPS関連タグからの推定
+                    If idSet.Contains(TagGpsLatitude) OrElse
+                       idSet.Contains(TagGpsLongitude) OrElse
+                       idSet.Contains(TagGpsLatitudeRef) OrElse
+                       idSet.Contains(TagGpsLongitudeRef) OrElse
+                       idSet.Contains(TagGpsIfd) Then
+                        info.HasGpsMetadata = True
+                        info.HasExifMetadata = True
+                    End If
 
-                        ' EXIF存在判定: メタデータタグ、またはExifIfdポインタからの推定
-                        If idSet.Contains(TagMake) OrElse
-                           idSet.Contains(TagModel) OrElse
-                           idSet.Contains(TagDateTime) OrElse
-                           idSet.Contains(TagDateTimeOriginal) OrElse
-                           idSet.Contains(TagExifIfd) Then
-                            info.HasExifMetadata = True
-                        End If
+                    ' EXIF存在判定: メタデータタグ、またはExifIfdポインタからの推定
+                    If idSet.Contains(TagMake) OrElse
+                       idSet.Contains(TagModel) OrElse
+                       idSet.Contains(TagDateTime) OrElse
+                       idSet.Contains(TagDateTimeOriginal) OrElse
+                       idSet.Contains(TagExifIfd) Then
+                        info.HasExifMetadata = True
+                    End If
 
-                        ' カメラモデル: img.GetPropertyItemで安全に取得（Value.Lengthガード済み）
-                        If idSet.Contains(TagModel) Then
-                            Try
-                                Dim item As PropertyItem = img.GetPropertyItem(TagModel)
-                                If item IsNot Nothing AndAlso item.Value IsNot Nothing AndAlso item.Value.Length > 0 Then
-                                    ' Trailing NUL terminators, spaces and tabs are removed; a
-                                    ' model that is blank after trimming leaves CameraModel empty.
-                                    Dim model As String = Encoding.ASCII.GetString(item.Value).Trim(ChrW(0), " "c, vbTab(0))
-                                    If Not String.IsNullOrWhiteSpace(model) Then
-                                        info.CameraModel = model
-                                    End If
+                    ' カメラモデル: img.GetPropertyItemで安全に取得（Value.Lengthガード済み）
+                    If idSet.Contains(TagModel) Then
+                        Try
+                            Dim item As PropertyItem = img.GetPropertyItem(TagModel)
+                            If item IsNot Nothing AndAlso item.Value IsNot Nothing AndAlso item.Value.Length > 0 Then
+                                ' Trailing NUL terminators, spaces and tabs are removed; a
+                                ' model that is blank after trimming leaves CameraModel empty.
+                                Dim model As String = Encoding.ASCII.GetString(item.Value).Trim(ChrW(0), " "c, vbTab(0))
+                                If Not String.IsNullOrWhiteSpace(model) Then
+                                    info.CameraModel = model
                                 End If
-                            Catch
-                                ' カメラモデル取得失敗は無視
-                            End Try
-                        End If
-                    End Using
+                            End If
+                        Catch
+                            ' カメラモデル取得失敗は無視
+                        End Try
+                    End If
+                End Using
             Catch
                 ' プロパティ解析の失敗は許容
             End Try
@@ -250,66 +250,66 @@ Namespace Services
             End If
 
             Try
-                    Using img As Image = Image.FromFile(filePath)
-                        Dim propIds() As Integer = img.PropertyIdList
-                        If propIds Is Nothing OrElse propIds.Length = 0 Then
-                            Return detail
-                        End If
+                Using img As Image = Image.FromFile(filePath)
+                    Dim propIds() As Integer = img.PropertyIdList
+                    If propIds Is Nothing OrElse propIds.Length = 0 Then
+                        Return detail
+                    End If
 
-                        ' Counts every property ID GDI+ reports, GPS entries included.
-                        detail.TotalExifTagCount = propIds.Length
-                        Dim idSet As New HashSet(Of Integer)(propIds)
+                    ' Counts every property ID GDI+ reports, GPS entries included.
+                    detail.TotalExifTagCount = propIds.Length
+                    Dim idSet As New HashSet(Of Integer)(propIds)
 
-                        ' GPS
-                        If idSet.Contains(TagGpsLatitude) OrElse
-                           idSet.Contains(TagGpsLongitude) OrElse
-                           idSet.Contains(TagGpsLatitudeRef) OrElse
-                           idSet.Contains(TagGpsLongitudeRef) OrElse
-                           idSet.Contains(TagGpsIfd) Then
-                            detail.HasGpsMetadata = True
-                            detail.HasExifMetadata = True
-                        End If
+                    ' GPS
+                    If idSet.Contains(TagGpsLatitude) OrElse
+                       idSet.Contains(TagGpsLongitude) OrElse
+                       idSet.Contains(TagGpsLatitudeRef) OrElse
+                       idSet.Contains(TagGpsLongitudeRef) OrElse
+                       idSet.Contains(TagGpsIfd) Then
+                        detail.HasGpsMetadata = True
+                        detail.HasExifMetadata = True
+                    End If
 
-                        ' EXIF
-                        If idSet.Contains(TagMake) OrElse
-                           idSet.Contains(TagModel) OrElse
-                           idSet.Contains(TagDateTime) OrElse
-                           idSet.Contains(TagDateTimeOriginal) OrElse
-                           idSet.Contains(TagExifIfd) Then
-                            detail.HasExifMetadata = True
-                        End If
+                    ' EXIF
+                    If idSet.Contains(TagMake) OrElse
+                       idSet.Contains(TagModel) OrElse
+                       idSet.Contains(TagDateTime) OrElse
+                       idSet.Contains(TagDateTimeOriginal) OrElse
+                       idSet.Contains(TagExifIfd) Then
+                        detail.HasExifMetadata = True
+                    End If
 
-                        ' Make / Model
-                        detail.CameraMake = ReadAsciiTag(img, idSet, TagMake)
-                        detail.CameraModel = ReadAsciiTag(img, idSet, TagModel)
+                    ' Make / Model
+                    detail.CameraMake = ReadAsciiTag(img, idSet, TagMake)
+                    detail.CameraModel = ReadAsciiTag(img, idSet, TagModel)
 
-                        ' Date Taken
-                        detail.DateTimeTaken = ReadAsciiTag(img, idSet, TagDateTimeOriginal)
-                        If String.IsNullOrWhiteSpace(detail.DateTimeTaken) Then
-                            detail.DateTimeTaken = ReadAsciiTag(img, idSet, TagDateTime)
-                        End If
+                    ' Date Taken
+                    detail.DateTimeTaken = ReadAsciiTag(img, idSet, TagDateTimeOriginal)
+                    If String.IsNullOrWhiteSpace(detail.DateTimeTaken) Then
+                        detail.DateTimeTaken = ReadAsciiTag(img, idSet, TagDateTime)
+                    End If
 
-                        ' Software
-                        detail.Software = ReadAsciiTag(img, idSet, TagSoftware)
+                    ' Software
+                    detail.Software = ReadAsciiTag(img, idSet, TagSoftware)
 
-                        ' Orientation
-                        If idSet.Contains(TagOrientation) Then
-                            Try
-                                Dim item As PropertyItem = img.GetPropertyItem(TagOrientation)
-                                ' Orientation is a 16-bit value read from the first two bytes;
-                                ' when the tag is absent or too short the default of 1 remains.
-                                If item IsNot Nothing AndAlso item.Value IsNot Nothing AndAlso item.Value.Length >= 2 Then
-                                    detail.OrientationValue = BitConverter.ToUInt16(item.Value, 0)
-                                End If
-                            Catch
-                            End Try
-                        End If
+                    ' Orientation
+                    If idSet.Contains(TagOrientation) Then
+                        Try
+                            Dim item As PropertyItem = img.GetPropertyItem(TagOrientation)
+                            ' Orientation is a 16-bit value read from the first two bytes;
+                            ' when the tag is absent or too short the default of 1 remains.
+                            If item IsNot Nothing AndAlso item.Value IsNot Nothing AndAlso item.Value.Length >= 2 Then
+                                detail.OrientationValue = BitConverter.ToUInt16(item.Value, 0)
+                            End If
+                        Catch
+                        End Try
+                    End If
 
-                        ' GPS概要（座標文字列）
-                        If detail.HasGpsMetadata Then
-                            detail.GpsSummary = TryFormatGpsCoordinates(img, idSet)
-                        End If
-                    End Using
+                    ' GPS概要（座標文字列）
+                    If detail.HasGpsMetadata Then
+                        detail.GpsSummary = TryFormatGpsCoordinates(img, idSet)
+                    End If
+                End Using
             Catch
             End Try
 
